@@ -36,4 +36,24 @@ Public Class Form6Tests
             Assert.Equal("批量转图", f.Text)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ColourDepth1WritesAOneBitBmpOfTheNearestBlackOrWhite()
+        Dim source As String = IO.Path.GetTempFileName()
+        Dim target As String = IO.Path.GetTempFileName()
+        Using b As New Bitmap(2, 2)
+            b.SetPixel(0, 0, Color.FromArgb(100, 100, 40))
+            b.SetPixel(1, 0, Color.FromArgb(150, 200, 40))
+            b.SetPixel(0, 1, Color.FromArgb(150, 200, 40))
+            b.SetPixel(1, 1, Color.FromArgb(100, 100, 40))
+            b.Save(source, Imaging.ImageFormat.Png)
+        End Using
+        Call New Picture_Capture.Form6().色彩深度1(source, target)
+        Using written As New Bitmap(target)
+            Assert.Equal(Imaging.ImageFormat.Bmp.Guid, written.RawFormat.Guid)
+            Assert.Equal(Imaging.PixelFormat.Format1bppIndexed, written.PixelFormat)
+            Assert.Equal({Color.Black.ToArgb(), Color.White.ToArgb(), Color.White.ToArgb(), Color.Black.ToArgb()},
+                         {written.GetPixel(0, 0).ToArgb(), written.GetPixel(1, 0).ToArgb(), written.GetPixel(0, 1).ToArgb(), written.GetPixel(1, 1).ToArgb()})
+        End Using
+    End Sub
 End Class
