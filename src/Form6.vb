@@ -152,7 +152,7 @@ Public Class Form6
             If FolderBrowserDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
                 ' Appending and then collapsing leaves one trailing backslash; a drive root C:\
                 ' becomes C:\\ and then C:\ again.
-                now_directory = FolderBrowserDialog1.SelectedPath & "\"
+                now_directory = FolderBrowserDialog1.SelectedPath & IO.Path.DirectorySeparatorChar
                 now_directory = now_directory.replace("\\", "\")
             Else
             End If
@@ -180,7 +180,7 @@ Public Class Form6
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
         Try
             If FolderBrowserDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
-                TextBox2.Text = FolderBrowserDialog1.SelectedPath & "\"
+                TextBox2.Text = FolderBrowserDialog1.SelectedPath & IO.Path.DirectorySeparatorChar
                 TextBox2.Text = TextBox2.Text.Replace("\\", "\")
             Else
             End If

@@ -15,6 +15,71 @@ Public Class Form6Tests
         t.Dispose()
     End Sub
 
+    ''' <summary>A new empty folder under the temp folder.</summary>
+    Private Shared Function NewFolder() As String
+        Return IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())).FullName
+    End Function
+
+    ''' <summary>Clicks a folder button of the shown form, choosing folder in its dialog.</summary>
+    Private Shared Sub ClickChoosing(f As Picture_Capture.Form6, button As Button, folder As String)
+        f.FolderBrowserDialog1.SelectedPath = folder
+        ClickAnswering(button, Sub(dialog) dialog.AcceptButton.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub SourceFolderListsItsJpgAndPngPicturesOnly()
+        Dim folder As String = NewFolder()
+        For Each name In {"a.jpg", "B.PNG", "c.txt"}
+            IO.File.WriteAllText(IO.Path.Combine(folder, name), "")
+        Next
+        Using f As New Picture_Capture.Form6()
+            f.Show()
+            ClickChoosing(f, f.Button1, folder)
+            Assert.Equal(folder & IO.Path.DirectorySeparatorChar, f.TextBox1.Text)
+            Assert.Equal({IO.Path.Combine(folder, "a.jpg"), IO.Path.Combine(folder, "B.PNG")}, f.ListBox1.Items.Cast(Of String)().OrderBy(Function(x) x))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DestinationFolderShowsTheChosenFolder()
+        Dim folder As String = NewFolder()
+        Using f As New Picture_Capture.Form6()
+            f.Show()
+            ClickChoosing(f, f.Button2, folder)
+            Assert.Equal(folder & IO.Path.DirectorySeparatorChar, f.TextBox2.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Button3WritesEachListedPictureAsAOneBitPng()
+        Dim source As String = NewFolder()
+        Dim destination As String = NewFolder()
+        Using f As New Picture_Capture.Form6()
+            For Each name In {"a.jpg", "b.png"}
+                Using b As New Bitmap(2, 1)
+                    b.SetPixel(0, 0, Color.FromArgb(100, 100, 40))
+                    b.SetPixel(1, 0, If(name = "a.jpg", Color.FromArgb(100, 100, 40), Color.FromArgb(150, 200, 40)))
+                    b.Save(IO.Path.Combine(source, name), If(name = "a.jpg", Imaging.ImageFormat.Jpeg, Imaging.ImageFormat.Png))
+                End Using
+                f.ListBox1.Items.Add(IO.Path.Combine(source, name))
+            Next
+            f.TextBox1.Text = source & IO.Path.DirectorySeparatorChar
+            f.TextBox2.Text = destination & IO.Path.DirectorySeparatorChar
+            f.Show()
+            f.Button3.PerformClick()
+            Assert.Equal("ok", f.Text)
+            Assert.False(IO.File.Exists(Application.StartupPath & "\temp1.bmp"))
+            Assert.Equal({"a.png", "b.png"}, IO.Directory.GetFiles(destination).Select(Function(x) IO.Path.GetFileName(x)).OrderBy(Function(x) x))
+            For Each expected In {({Color.Black, Color.Black}), ({Color.Black, Color.White})}.Zip({"a.png", "b.png"}, Function(c, n) Tuple.Create(n, c))
+                Using written As New Bitmap(IO.Path.Combine(destination, expected.Item1))
+                    Assert.Equal(Imaging.ImageFormat.Png.Guid, written.RawFormat.Guid)
+                    Assert.Equal(Imaging.PixelFormat.Format1bppIndexed, written.PixelFormat)
+                    Assert.Equal(expected.Item2.Select(Function(c) c.ToArgb()), {written.GetPixel(0, 0).ToArgb(), written.GetPixel(1, 0).ToArgb()})
+                End Using
+            Next
+        End Using
+    End Sub
+
     <Theory>
     <InlineData("", "out", "来源文件夹为空")>
     <InlineData("in", "", "目的文件夹为空")>
