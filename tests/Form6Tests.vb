@@ -26,6 +26,29 @@ Public Class Form6Tests
         ClickAnswering(button, Sub(dialog) dialog.AcceptButton.PerformClick())
     End Sub
 
+    ' Nearer black, and nearer white.
+    Private Shared ReadOnly Dark As Color = Color.FromArgb(100, 100, 40)
+    Private Shared ReadOnly Light As Color = Color.FromArgb(150, 200, 40)
+
+    ''' <summary>Saves a picture two pixels wide whose pixels, row by row, are pixels.</summary>
+    Private Shared Sub SavePicture(path As String, format As Imaging.ImageFormat, ParamArray pixels As Color())
+        Using b As New Bitmap(2, pixels.Length \ 2)
+            For i As Integer = 0 To pixels.Length - 1
+                b.SetPixel(i Mod 2, i \ 2, pixels(i))
+            Next
+            b.Save(path, format)
+        End Using
+    End Sub
+
+    ''' <summary>Checks that path holds a one-bit picture in format whose pixels, row by row, are expected.</summary>
+    Private Shared Sub AssertOneBit(path As String, format As Imaging.ImageFormat, ParamArray expected As Color())
+        Using written As New Bitmap(path)
+            Assert.Equal(format.Guid, written.RawFormat.Guid)
+            Assert.Equal(Imaging.PixelFormat.Format1bppIndexed, written.PixelFormat)
+            Assert.Equal(expected.Select(Function(c) c.ToArgb()), Enumerable.Range(0, expected.Length).Select(Function(i) written.GetPixel(i Mod 2, i \ 2).ToArgb()))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub SourceFolderListsItsJpgAndPngPicturesOnly()
         Dim folder As String = NewFolder()
@@ -54,30 +77,20 @@ Public Class Form6Tests
     Public Sub Button3WritesEachListedPictureAsAOneBitPng()
         Dim source As String = NewFolder()
         Dim destination As String = NewFolder()
+        SavePicture(IO.Path.Combine(source, "a.jpg"), Imaging.ImageFormat.Jpeg, Dark, Dark)
+        SavePicture(IO.Path.Combine(source, "b.png"), Imaging.ImageFormat.Png, Dark, Light)
         Using f As New Picture_Capture.Form6()
-            For Each name In {"a.jpg", "b.png"}
-                Using b As New Bitmap(2, 1)
-                    b.SetPixel(0, 0, Color.FromArgb(100, 100, 40))
-                    b.SetPixel(1, 0, If(name = "a.jpg", Color.FromArgb(100, 100, 40), Color.FromArgb(150, 200, 40)))
-                    b.Save(IO.Path.Combine(source, name), If(name = "a.jpg", Imaging.ImageFormat.Jpeg, Imaging.ImageFormat.Png))
-                End Using
-                f.ListBox1.Items.Add(IO.Path.Combine(source, name))
-            Next
+            f.ListBox1.Items.AddRange({IO.Path.Combine(source, "a.jpg"), IO.Path.Combine(source, "b.png")})
             f.TextBox1.Text = source & IO.Path.DirectorySeparatorChar
             f.TextBox2.Text = destination & IO.Path.DirectorySeparatorChar
             f.Show()
             f.Button3.PerformClick()
             Assert.Equal("ok", f.Text)
-            Assert.False(IO.File.Exists(Application.StartupPath & "\temp1.bmp"))
-            Assert.Equal({"a.png", "b.png"}, IO.Directory.GetFiles(destination).Select(Function(x) IO.Path.GetFileName(x)).OrderBy(Function(x) x))
-            For Each expected In {({Color.Black, Color.Black}), ({Color.Black, Color.White})}.Zip({"a.png", "b.png"}, Function(c, n) Tuple.Create(n, c))
-                Using written As New Bitmap(IO.Path.Combine(destination, expected.Item1))
-                    Assert.Equal(Imaging.ImageFormat.Png.Guid, written.RawFormat.Guid)
-                    Assert.Equal(Imaging.PixelFormat.Format1bppIndexed, written.PixelFormat)
-                    Assert.Equal(expected.Item2.Select(Function(c) c.ToArgb()), {written.GetPixel(0, 0).ToArgb(), written.GetPixel(1, 0).ToArgb()})
-                End Using
-            Next
         End Using
+        Assert.False(IO.File.Exists(Application.StartupPath & "\temp1.bmp"))
+        Assert.Equal(2, IO.Directory.GetFiles(destination).Length)
+        AssertOneBit(IO.Path.Combine(destination, "a.png"), Imaging.ImageFormat.Png, Color.Black, Color.Black)
+        AssertOneBit(IO.Path.Combine(destination, "b.png"), Imaging.ImageFormat.Png, Color.Black, Color.White)
     End Sub
 
     <Theory>
@@ -106,19 +119,8 @@ Public Class Form6Tests
     Public Sub ColourDepth1WritesAOneBitBmpOfTheNearestBlackOrWhite()
         Dim source As String = IO.Path.GetTempFileName()
         Dim target As String = IO.Path.GetTempFileName()
-        Using b As New Bitmap(2, 2)
-            b.SetPixel(0, 0, Color.FromArgb(100, 100, 40))
-            b.SetPixel(1, 0, Color.FromArgb(150, 200, 40))
-            b.SetPixel(0, 1, Color.FromArgb(150, 200, 40))
-            b.SetPixel(1, 1, Color.FromArgb(100, 100, 40))
-            b.Save(source, Imaging.ImageFormat.Png)
-        End Using
+        SavePicture(source, Imaging.ImageFormat.Png, Dark, Light, Light, Dark)
         Call New Picture_Capture.Form6().色彩深度1(source, target)
-        Using written As New Bitmap(target)
-            Assert.Equal(Imaging.ImageFormat.Bmp.Guid, written.RawFormat.Guid)
-            Assert.Equal(Imaging.PixelFormat.Format1bppIndexed, written.PixelFormat)
-            Assert.Equal({Color.Black.ToArgb(), Color.White.ToArgb(), Color.White.ToArgb(), Color.Black.ToArgb()},
-                         {written.GetPixel(0, 0).ToArgb(), written.GetPixel(1, 0).ToArgb(), written.GetPixel(0, 1).ToArgb(), written.GetPixel(1, 1).ToArgb()})
-        End Using
+        AssertOneBit(target, Imaging.ImageFormat.Bmp, Color.Black, Color.White, Color.White, Color.Black)
     End Sub
 End Class
