@@ -145,15 +145,17 @@ Public Class Form6
         Dim b2 As Bitmap = Form6.CopyToBpp(b, 1)
         ' Writes BMP data whatever extension newFile carries.
         b2.Save(newFile, Imaging.ImageFormat.Bmp)
+        b.Dispose()
+        b2.Dispose()
     End Sub
     Dim now_directory
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         Try
             If FolderBrowserDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
-                ' Appending and then collapsing leaves one trailing backslash; a drive root C:\
-                ' becomes C:\\ and then C:\ again.
+                ' Appending and then collapsing a doubled end leaves one trailing backslash; a drive
+                ' root C:\ becomes C:\\ and then C:\ again, and a share's leading \\ stays.
                 now_directory = FolderBrowserDialog1.SelectedPath & IO.Path.DirectorySeparatorChar
-                now_directory = now_directory.replace("\\", "\")
+                If now_directory.EndsWith("\\") Then now_directory = now_directory.Remove(now_directory.Length - 1)
             Else
             End If
             ' On cancel the previous folder is listed again; if none was ever chosen,
@@ -181,7 +183,7 @@ Public Class Form6
         Try
             If FolderBrowserDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
                 TextBox2.Text = FolderBrowserDialog1.SelectedPath & IO.Path.DirectorySeparatorChar
-                TextBox2.Text = TextBox2.Text.Replace("\\", "\")
+                If TextBox2.Text.EndsWith("\\") Then TextBox2.Text = TextBox2.Text.Remove(TextBox2.Text.Length - 1)
             Else
             End If
         Catch ex As Exception

@@ -20,6 +20,11 @@ Public Class Form6Tests
         Return IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())).FullName
     End Function
 
+    ''' <summary>A new folder whose name holds a doubled backslash, as a network share's path begins.</summary>
+    Private Shared Function NewShareLikeFolder() As String
+        Return IO.Directory.CreateDirectory(IO.Path.Combine(NewFolder(), "\\server\share")).FullName
+    End Function
+
     ''' <summary>Clicks a folder button of the shown form, choosing folder in its dialog.</summary>
     Private Shared Sub ClickChoosing(f As Picture_Capture.Form6, button As Button, folder As String)
         f.FolderBrowserDialog1.SelectedPath = folder
@@ -51,7 +56,7 @@ Public Class Form6Tests
 
     <Fact>
     Public Sub SourceFolderListsItsJpgAndPngPicturesOnly()
-        Dim folder As String = NewFolder()
+        Dim folder As String = NewShareLikeFolder()
         For Each name In {"a.jpg", "B.PNG", "c.txt"}
             IO.File.WriteAllText(IO.Path.Combine(folder, name), "")
         Next
@@ -65,7 +70,7 @@ Public Class Form6Tests
 
     <Fact>
     Public Sub DestinationFolderShowsTheChosenFolder()
-        Dim folder As String = NewFolder()
+        Dim folder As String = NewShareLikeFolder()
         Using f As New Picture_Capture.Form6()
             f.Show()
             ClickChoosing(f, f.Button2, folder)
