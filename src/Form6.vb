@@ -5,7 +5,7 @@ Public Class Form6
     ''' and b, e.g. MAKERGB(255,255,255) = &amp;HFFFFFF.
     ''' </summary>
     Private Shared Function MAKERGB(ByVal r As Integer, ByVal g As Integer, ByVal b As Integer) As UInt32
-        Return CType(CType(CType((b And 255), UInt32), Int32), UInt32) Or CType(CType(CType((CType((r And 255), UInt32) << 8), Int32), UInt32), UInt32) Or CType(CType(CType((CType((g And 255), UInt32) << 16), Int32), UInt32), UInt32)
+        Return CType((b And 255), UInt32) Or (CType((r And 255), UInt32) << 8) Or (CType((g And 255), UInt32) << 16)
     End Function
     ''' <summary>
     ''' Draws b straight onto the screen DC at (x, y), outside any window.
