@@ -76,9 +76,9 @@ Public Class Form6
         bmi.biPlanes = 1
         bmi.biBitCount = CShort(bpp)
         bmi.biCompression = BI_RGB
-        ' Rounds the width up to whole bytes at one bit per pixel; w=10, h=3 gives 17 And ... =
+        ' Rounds the width up to whole bytes at one bit per pixel; w=10, h=3 gives 17 And Not 7 =
         ' 16, then 16*3/8 = 6.
-        bmi.biSizeImage = CType((((w + 7) And 4294967288) * h / 8), UInt32)
+        bmi.biSizeImage = CType((((w + 7) And Not 7L) * h / 8), UInt32)
         bmi.biXPelsPerMeter = 1000000 ' not really important
         bmi.biYPelsPerMeter = 1000000 ' not really important
         ' 1 << 1 = 2 colours for bpp 1, 1 << 8 = 256 for bpp 8.
