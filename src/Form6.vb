@@ -210,21 +210,21 @@ Public Class Form6
             ' Only the base name is kept, so a.jpg and a.png both map to a.png, and the later one
             ' in the list replaces the earlier.
             Dim newFile As String = TextBox2.Text & IO.Path.GetFileNameWithoutExtension(temp_file) & ".png"
-            Dim Upload_location As String = Application.StartupPath & "\temp1.bmp"
+            Dim temp_bmp As String = Application.StartupPath & "\temp1.bmp"
             ' Fixed file in the program folder; a leftover from an earlier run is removed before
             ' reuse.
-            If My.Computer.FileSystem.FileExists(Upload_location) = True Then My.Computer.FileSystem.DeleteFile(Upload_location, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+            If My.Computer.FileSystem.FileExists(temp_bmp) = True Then My.Computer.FileSystem.DeleteFile(temp_bmp, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
             Dim b As New Bitmap(temp_file)
             Dim b2 As Bitmap = Form6.CopyToBpp(b, 1)
-            b2.Save(Upload_location, Imaging.ImageFormat.Bmp)
-            Dim b3 As New Bitmap(Upload_location)
+            b2.Save(temp_bmp, Imaging.ImageFormat.Bmp)
+            Dim b3 As New Bitmap(temp_bmp)
             b3.Save(newFile, Imaging.ImageFormat.Png)
             ' A Bitmap opened from a file keeps that file locked until disposed, so b3 must be
             ' disposed before temp1.bmp is deleted.
             b3.Dispose()
             b.Dispose()
             b2.Dispose()
-            My.Computer.FileSystem.DeleteFile(Upload_location, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+            My.Computer.FileSystem.DeleteFile(temp_bmp, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
         Next
         Me.Text = "ok"
     End Sub
